@@ -589,5 +589,12 @@ Module Module1
     Public Const OPEN_EXISTING As Short = &H3S
     Public Const INVALID_HANDLE_VALUE As Short = -1S
 
+    ' The sensor's library and the CH341 port driver.
+    Public Declare Function InitSensor Lib "TH1000Sensor.dll" (ByVal reserved As Integer, ByRef portNumber As Integer) As Integer
+    Public Declare Function GetLastErr Lib "TH1000Sensor.dll" () As Integer
+    Public Declare Function ReadValue Lib "TH1000Sensor.dll" (ByVal address As Integer) As Byte
+    Public Declare Sub GetTH1000Too Lib "TH1000Sensor.dll" (ByRef thermocouple As Double, ByRef environment As Double)
+    Public Declare Function CH341PtNameIsCH341 Lib "CH341PT.dll" (ByVal portName As String) As Boolean
+
 
 End Module
