@@ -431,6 +431,14 @@ Partial Public Class main
 
     End Sub
 
+    Public Sub playMusic(ByVal soundFile As String)
+        PlaySound(soundFile)
+    End Sub
+
+    Public Sub playMusicE(ByVal soundFile As String)
+        PlaySound(soundFile)
+    End Sub
+
     Public Sub executeFile(ByVal filePath As String)
         If System.IO.File.Exists(filePath) = True Then
             ' The path is quoted so a path with spaces starts as one program.
