@@ -28,7 +28,7 @@ Partial Public Class main
         If (Me.rabRead.Checked And fistReadValue) Then
             ListCurve = ListCurve + 1
             With Me.DataGridView1.Rows
-                .Add(ListCurve, Date.Now, Lab1000.Text, Lab75.Text)
+                .Add(ListCurve, Date.Now, Lab75.Text, Lab1000.Text)
             End With
             Me.DataGridView1.FirstDisplayedScrollingRowIndex = Me.DataGridView1.Rows.Count - 1
             Me.DataGridView1.Rows(Me.DataGridView1.Rows.Count - 1).Selected = True
@@ -253,9 +253,9 @@ Partial Public Class main
 
     Private Sub numEmail_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nudEmail.ValueChanged
         If isFormLoadOver Then
-            ' Seconds to milliseconds, as for the other timers. The value is saved at once, unlike
-            ' the recording interval.
-            timer_Email.Interval = nudEmail.Value * 1000
+            ' Minutes to milliseconds, as in Form1_Load. The value is saved at once, unlike the
+            ' recording interval.
+            timer_Email.Interval = nudEmail.Value * 60 * 1000
             My.Settings.SendMailTick = Me.nudEmail.Value
             My.Settings.Save()
         End If
@@ -271,7 +271,7 @@ Partial Public Class main
 
     End Sub
 
-    Private Sub btnSaveDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSaveDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveDir.Click
         FolderBrowserDialog1.SelectedPath = txtSaveDir.Text
         FolderBrowserDialog1.ShowDialog()
         If FolderBrowserDialog1.SelectedPath <> "" Then '选择了文件 
