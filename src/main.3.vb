@@ -441,7 +441,6 @@ bug:
         If threadFlag = True Then
             Dim sendT As Thread = New Thread(AddressOf threadRead)
             threadFlag = False
-            sendT.Start()
             If Read_flag = 0 Then
                 Lab75.ForeColor = Color.Red
                 Lab1000.ForeColor = Color.Red
@@ -514,6 +513,14 @@ bug:
                     Lab1000ave.Text = indexHtValue(htShowText, "Avg") & av1000
                 End If
             End If
+            ' Runs after the calibration above on the same tick, so the seeded max, min and
+            ' average are already in display units. The next read starts only after both, so it
+            ' can't change the values they use.
+            If firstData Then
+                firstData = False
+                Call MaXMinAverage_firstData()
+            End If
+            sendT.Start()
 
         End If
 
@@ -543,13 +550,6 @@ bug:
                 Call executeFile(txtEExePath.Text)
             End If
         End If
-        ' Runs after the calibration above on the same tick, so the seeded max, min and average
-        ' are already in display units.
-        If firstData Then
-            firstData = False
-            Call MaXMinAverage_firstData()
-        End If
-
     End Sub
     Public Sub threadRead()
         Call GetTH1000Too(temp1000, Temp_Buffer)
