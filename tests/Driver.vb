@@ -28,8 +28,12 @@ Friend Module Driver
     ''' lines.
     ''' </summary>
     Friend Sub NewProfile(Optional ByVal readings As String = "25 21")
-        Settings.Reset()
+        For Each setting As Configuration.SettingsProperty In Settings.Properties
+            Settings(setting.Name) = Convert.ChangeType(setting.DefaultValue, setting.PropertyType, Globalization.CultureInfo.InvariantCulture)
+        Next
         Settings.firstRunProgramer = False
+        Settings.SaveDir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Settings.Save()
         File.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DefaultLanguage.txt"))
         Environment.SetEnvironmentVariable("TH1000_PORT", Nothing)
         Environment.SetEnvironmentVariable("TH1000_ERROR", Nothing)
