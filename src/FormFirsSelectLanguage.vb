@@ -8,8 +8,9 @@ Public Class FormFirsSelectLanguage
         ' This stores the position in the list, -1 if nothing is chosen, not the bound value.
         My.Settings.Language = cboLanguageList.SelectedIndex
         My.Settings.Save()
-        ' Hide keeps the form instance alive.
-        Me.Hide()
+        ' Close ends the dialog and gives the main window back its input; a form shown by
+        ' ShowDialog isn't disposed on Close, so the instance stays alive.
+        Me.Close()
     End Sub
 
     Private Sub FormFirsSelectLanguage_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

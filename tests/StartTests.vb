@@ -39,6 +39,7 @@ Public Class StartTests
             Assert.Equal({"Please select a language"}, Dialogs)
             Assert.Equal("USB 热电偶 V3.6.1", window.Text)
             Assert.Equal("简体中文", window.cboLanguage.Text)
+            Assert.True(window.Enabled)
         End Using
         Settings.Reload()
         Assert.False(Settings.firstRunProgramer)
