@@ -14,6 +14,17 @@ Namespace My
             End Get
         End Property
 
+        ''' <summary>
+        ''' Mono's settings provider saves a value that was never set as empty, so each loaded
+        ''' value is set once, and is saved as it is.
+        ''' </summary>
+        Protected Overrides Sub OnSettingsLoaded(ByVal sender As Object, ByVal e As Global.System.Configuration.SettingsLoadedEventArgs)
+            MyBase.OnSettingsLoaded(sender, e)
+            For Each value As Global.System.Configuration.SettingsPropertyValue In Me.PropertyValues
+                value.PropertyValue = value.PropertyValue
+            Next
+        End Sub
+
         <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("True")> _
         Public Property firstRunProgramer() As Boolean
             Get
