@@ -42,10 +42,7 @@ Public Class AlarmTests
     Public Sub CheckBoxesEnableTheirPathsAndButtonsPickFiles()
         NewProfile()
         Dim wav = Path.GetTempFileName()
-        Answer = Sub(dialog)
-                     dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = wav
-                     Click(dialog, "Open")
-                 End Sub
+        Answer = OpenFile(wav)
         Using window = Open()
             window.TabControl1.SelectedTab = window.tabSetting
             For Each boxes In {(window.chkTASound, window.txtTWavPath, window.btnTWavBro), (window.chkTAExe, window.txtTExePath, window.btnTExeBro),

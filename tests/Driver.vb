@@ -57,6 +57,14 @@ Friend Module Driver
         Return window
     End Function
 
+    ''' <summary>An answer that types the file's name into a file dialog and opens it.</summary>
+    Friend Function OpenFile(ByVal file As String) As Action(Of Form)
+        Return Sub(dialog)
+                   dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                   Click(dialog, "Open")
+               End Sub
+    End Function
+
     Friend Sub Click(ByVal form As Form, ByVal text As String)
         form.Controls.OfType(Of Button)().First(Function(b) b.Text = text).PerformClick()
     End Sub

@@ -36,10 +36,7 @@ Public Class LoggingTests
         NewProfile()
         Dim csv As String = Path.GetTempFileName()
         File.WriteAllText(csv, "NO,  DateTime" & vbLf & "1  25.00 C")
-        Answer = Sub(dialog)
-                     dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = csv
-                     Click(dialog, "Open")
-                 End Sub
+        Answer = OpenFile(csv)
         Using window = Open()
             window.TabControl1.SelectedTab = window.tabShowData
             window.btnBrowse.PerformClick()
