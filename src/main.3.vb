@@ -206,9 +206,8 @@ Partial Public Class main
         max1000 = temp1000
         min1000 = temp1000
         av1000 = temp1000
-        ' 1874.75 is the Fahrenheit form of 1023.75. Either value marks the thermocouple as
-        ' ERRtype instead of showing statistics.
-        If max1000 = 1023.75 Or max1000 = 1874.75 Then
+        ' An open thermocouple shows ERRtype instead of statistics.
+        If openThermocouple Then
             Lab1000.Text = "ERRtype"
             Lab1000.BackColor = Color.Brown
             Lab1000max.Text = indexHtValue(htShowText, "Max")
@@ -489,10 +488,8 @@ bug:
                 ' gives 22. Format also rounds the stored value to two decimals.
                 avtemp = Format((avtemp + Temp_Buffer) / 2, "0.00")
                 Lab_AV.Text = indexHtValue(htShowText, "Avg") & avtemp
-                ' Compares the formatted label text, so it only matches while the "##0.00" format
-                ' and the " C"/" F" suffixes above stay as they are. 1874.75 is 1023.75 converted:
-                ' 1023.75 * 9 / 5 + 32.
-                If Lab1000.Text = "1023.75 C" Or Lab1000.Text = "1874.75 F" Then
+                ' The raw reading decides, as calibration and smoothing change the 1023.75 mark.
+                If openThermocouple Then
                     My.Settings.Lab1000 = False
                     Lab1000.Text = "ERRtype"
                     Lab1000.BackColor = Color.Brown
@@ -553,7 +550,10 @@ bug:
     End Sub
     Public Sub threadRead()
         Call GetTH1000Too(temp1000, Temp_Buffer)
-        threadFlag = True
+        ' After an open thermocouple the history holds its 1023.75 mark, so the next reading
+        ' starts the smoothing anew.
+        If openThermocouple Then lastTemp = temp1000
+        openThermocouple = (temp1000 = 1023.75)
         ' The first read seeds the history with itself, so the first smoothed value equals the raw
         ' reading.
         If firstRead Then
@@ -574,6 +574,8 @@ bug:
             firstData = True
 
         End If
+        ' Set last, so the tick never uses values that this read is still changing.
+        threadFlag = True
     End Sub
     Private Sub Timer_read_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If Read_flag = 255 Then

@@ -122,6 +122,11 @@ Partial Public Class main
     Dim firstThreadRead As Boolean = True
     Dim threadFlag As Boolean = True
     ''' <summary>
+    ''' Set by threadRead when the device's raw reading is 1023.75, its mark for an open
+    ''' thermocouple, before smoothing and calibration change that value.
+    ''' </summary>
+    Dim openThermocouple As Boolean = False
+    ''' <summary>
     ''' A Hashtable stores keys and values as Object, so every read needs a cast. Looking up a
     ''' missing key returns Nothing rather than throwing.
     ''' </summary>

@@ -1,3 +1,5 @@
+Imports System.IO
+
 ''' <summary>Jobs 3, 4 and 5: connecting, checking the device and reading it.</summary>
 Public Class DeviceTests
 
@@ -90,13 +92,18 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
-    Public Sub OpenThermocoupleShowsErrType()
+    Public Sub OpenThermocoupleShowsErrTypeWhateverTheCalibration()
         NewProfile("1023.75 21")
+        Settings.ThermometerOffset = 1
         Using window = Open()
             WaitFor(Function() window.Lab75.Text = "21.00 C")
             Pump(0.5)
             Assert.Equal("ERRtype", window.Lab1000.Text)
             Assert.Equal("Max Temp:", window.Lab1000max.Text)
+            ' Reconnected, the first reading is not smoothed with the open mark.
+            File.AppendAllText(Environment.GetEnvironmentVariable("TH1000_READINGS"), vbLf & "25 21")
+            WaitFor(Function() window.Lab1000.Text <> "ERRtype")
+            Assert.Equal("26.00 C", window.Lab1000.Text)
         End Using
     End Sub
 
