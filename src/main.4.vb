@@ -422,7 +422,8 @@ Partial Public Class main
     Public Sub PlaySound(ByVal soundFile As String)
 
         ' Path.Combine returns soundFile unchanged when it is absolute, so both stored relative
-        ' names and full paths are accepted.
+        ' names and full paths are accepted, whatever the current folder.
+        soundFile = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, soundFile)
         If System.IO.File.Exists(soundFile) = True Then
             Dim PlaySoundNew As PlaySound = New PlaySound
             PlaySoundNew.PlaySound(System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, soundFile))
@@ -440,6 +441,8 @@ Partial Public Class main
     End Sub
 
     Public Sub executeFile(ByVal filePath As String)
+        ' Stored paths are relative to the startup folder, as for the sound files.
+        filePath = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, filePath)
         If System.IO.File.Exists(filePath) = True Then
             ' The path is quoted so a path with spaces starts as one program.
             Shell("""" & filePath & """", AppWinStyle.MinimizedFocus)

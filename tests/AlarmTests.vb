@@ -30,6 +30,31 @@ Public Class AlarmTests
         Assert.Equal(environmentAlarm, File.Exists(Path.Combine(folder, "e.sh.ran")))
     End Sub
 
+    <Fact>
+    Public Sub NamesStoredRelativeAreFoundBesideTheProgramFromAnyFolder()
+        NewProfile("25 21")
+        Dim log = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("TH1000_SOUND_LOG", log)
+        Dim folder = Application.StartupPath
+        File.Delete(Path.Combine(folder, "alarm.sh.ran"))
+        Settings.TherUpper = "20" : Settings.TSoundAlarm = True : Settings.TExeAlarm = True
+        Settings.soundTWavPath = Path.GetFileName(Alarm(folder, "alarm.wav"))
+        Settings.exeTPath = Path.GetFileName(Alarm(folder, "alarm.sh"))
+        Dim current = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Path.GetTempPath()
+        Try
+            Using window = Open()
+                WaitFor(Function() File.Exists(Path.Combine(folder, "alarm.sh.ran")) AndAlso File.ReadAllLines(log).Contains(Path.Combine(folder, "alarm.wav")))
+            End Using
+        Finally
+            Environment.CurrentDirectory = current
+            ' The startup folder is the test host's: leave nothing there.
+            For Each name In {"alarm.wav", "alarm.sh", "alarm.sh.ran"}
+                File.Delete(Path.Combine(folder, name))
+            Next
+        End Try
+    End Sub
+
     ''' <summary>A wav file, or a program that leaves name.ran when it runs.</summary>
     Private Function Alarm(ByVal folder As String, ByVal name As String) As String
         Dim file = Path.Combine(folder, name)
