@@ -272,6 +272,7 @@ Public Class CurveCtrl
             _dataLen = Value
             ' ReDim without Preserve discards the stored history.
             ReDim _data(Value)
+            _currentLen = 0
             ' Example: width 200, margin 0 and 128 samples give 1.5625 pixels per sample.
             _xUnitLen = (Me.Width - (_gridMargin * 2)) / Value
         End Set
@@ -286,7 +287,7 @@ Public Class CurveCtrl
             _pictureBox.Refresh()
         End Set
     End Property
-    <Category("网格"), Description("是否从左往右绘制"), DefaultValue(True)> _
+    <Category("网格"), Description("是否从左往右绘制"), DefaultValue(False)> _
     Public Property LeftToRight() As Boolean
         Get
             Return _leftToRight
@@ -344,6 +345,8 @@ Public Class CurveCtrl
 
         ' A resize replaces both bitmaps, so the curve disappears until the next DrawItem. A zero
         ' width or height makes the Bitmap constructor throw.
+        If _pictureBox.Image IsNot Nothing Then _pictureBox.Image.Dispose()
+        If Me.BackgroundImage IsNot Nothing Then Me.BackgroundImage.Dispose()
         _pictureBox.Image = New Bitmap(Me.Width, Me.Height)
         Me.BackgroundImage = New Bitmap(Me.Width, Me.Height)
     End Sub
@@ -412,7 +415,7 @@ Public Class CurveCtrl
 
                 count = (_yMidValue / _xGraduate)
                 For i = 0 To count
-                    ig.DrawLine(linePen, _yMidValue - i * _xGraduate, y1, _yMidValue - i * _xGraduate, y2)
+                    ig.DrawLine(linePen, _gridMargin + _yMidValue - i * _xGraduate, y1, _gridMargin + _yMidValue - i * _xGraduate, y2)
                 Next
 
             End If
@@ -434,13 +437,15 @@ Public Class CurveCtrl
 
                 x2 = _gridMargin + _yMidValue + _yGraduateHeight
 
+                ' Ticks step every _yGraduate pixels from the X axis, first down to the bottom, then
+                ' up to the top.
                 Dim mid As Integer = Me.Height / 2 - _xMidValue
-                count = (mid) / _yGraduateHeight
+                count = (Me.Height - mid) / _yGraduate
                 For i = 0 To count
-                    ig.DrawLine(linePen, x1, i * _yGraduate + _gridMargin + mid, x2, i * _yGraduate + _gridMargin + mid)
+                    ig.DrawLine(linePen, x1, i * _yGraduate + mid, x2, i * _yGraduate + mid)
                 Next
 
-                count = (Me.Height - mid) / _yGraduateHeight
+                count = (mid) / _yGraduate
                 For i = 0 To count
                     ig.DrawLine(linePen, x1, mid - i * _yGraduate, x2, mid - i * _yGraduate)
                 Next
@@ -448,6 +453,7 @@ Public Class CurveCtrl
 
         End If
 
+        linePen.Dispose()
         Me.ResumeLayout()
     End Sub
 
@@ -481,18 +487,20 @@ Public Class CurveCtrl
             ' Each segment joins two samples, so the first call draws nothing. The newest sample
             ' is at the left, starting at the Y axis.
             For i = 1 To _currentLen - 1
-                ' Example: height 150, margin 0, _xMidValue 0 and 75 pixels per unit put a value
-                ' of 0.5 at y = 75 - 37.5 = 37.5.
-                ig.DrawLine(curvePen, _gridMargin + _yMidValue + (i - 1) * _xUnitLen, CSng(Me.Height) / 2 - _gridMargin - _xMidValue - _data(i - 1) * _yUnitLen, _gridMargin + _yMidValue + i * _xUnitLen, CSng(Me.Height) / 2 - _gridMargin - _xMidValue - _data(i) * _yUnitLen)
+                ' Example: height 150, _xMidValue 0 and 75 pixels per unit put a value of 0.5 at
+                ' y = 75 - 37.5 = 37.5, and 0 on the X axis whatever the margin.
+                ig.DrawLine(curvePen, _gridMargin + _yMidValue + (i - 1) * _xUnitLen, CSng(Me.Height) / 2 - _xMidValue - _data(i - 1) * _yUnitLen, _gridMargin + _yMidValue + i * _xUnitLen, CSng(Me.Height) / 2 - _xMidValue - _data(i) * _yUnitLen)
             Next
         Else
             ' Here the newest sample is at the right edge, and older samples move left by
             ' _xUnitLen each.
             For i = 1 To _currentLen - 1
-                ig.DrawLine(curvePen, CSng(Me.Width) - _gridMargin - (i - 1) * _xUnitLen, CSng(Me.Height) / 2 - _gridMargin - _xMidValue - _data(i - 1) * _yUnitLen, CSng(Me.Width) - _gridMargin - i * _xUnitLen, CSng(Me.Height) / 2 - _gridMargin - _xMidValue - _data(i) * _yUnitLen)
+                ig.DrawLine(curvePen, CSng(Me.Width) - _gridMargin - (i - 1) * _xUnitLen, CSng(Me.Height) / 2 - _xMidValue - _data(i - 1) * _yUnitLen, CSng(Me.Width) - _gridMargin - i * _xUnitLen, CSng(Me.Height) / 2 - _xMidValue - _data(i) * _yUnitLen)
             Next
         End If
 
+        curvePen.Dispose()
+        ig.Dispose()
         ' Refresh shows the updated bitmap together with the grid behind it.
         _pictureBox.Refresh()
     End Sub
