@@ -259,7 +259,7 @@ err_line:
     End Function
     Function Dec2Bin(ByVal bDec As Double) As String ''十进制转成二级制
         On Error GoTo bug
-        If bDec > 255 Then Dec2Bin = "-1"
+        If bDec > 255 Then Dec2Bin = "-1" : Exit Function
         Dim strBin As String
         strBin = ""
         Do While bDec > 0

@@ -213,10 +213,10 @@ Partial Public Class main
             mail.BodyEncoding = Encoding.UTF8
             mail.IsBodyHtml = True
             smtp.Send(mail)
-            TotalSend_ok = TotalSend_ok + 1
+            Interlocked.Increment(TotalSend_ok)
         Catch ex As Exception
 
-            Totalsend_err = Totalsend_err + 1
+            Interlocked.Increment(Totalsend_err)
         End Try
         SetText(TotalSend_ok & " " & indexHtValue(htShowText, "success") & "/" & TotalSend_ok + Totalsend_err & " " & indexHtValue(htShowText, "total"))
 
