@@ -426,7 +426,7 @@ Partial Public Class main
         soundFile = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, soundFile)
         If System.IO.File.Exists(soundFile) = True Then
             Dim PlaySoundNew As PlaySound = New PlaySound
-            PlaySoundNew.PlaySound(System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, soundFile))
+            PlaySoundNew.PlaySound(soundFile)
         End If
 
 
