@@ -24,7 +24,7 @@ Public Class CurveCtrl
     Private _xGraduate As Integer = 10
     Private _xGraduateHeight As Single = 3
     Private _xGraduateDouble As Boolean = True
-    Private _xGraduateLable As Integer = 0
+    Private _xGraduateLabel As Integer = 0
 
     Private _yAxisEnable As Boolean = False
     Private _yMidValue As Single = 0
@@ -33,7 +33,7 @@ Public Class CurveCtrl
     Private _yGraduateDouble As Boolean = True
     Private _yScale As Single = 1
     Private _yZero As Single = 0
-    Private _yGraduateLable As Integer = 0
+    Private _yGraduateLabel As Integer = 0
 
 
     ''' <summary>
@@ -170,12 +170,12 @@ Public Class CurveCtrl
         End Set
     End Property
     <Category("网格"), Description("x轴上要显示的数值,如果为0,不显示"), DefaultValue(0)> _
-        Public Property XGraduateLable() As Integer
+        Public Property XGraduateLabel() As Integer
         Get
-            Return _xGraduateLable
+            Return _xGraduateLabel
         End Get
         Set(ByVal Value As Integer)
-            _xGraduateLable = Value
+            _xGraduateLabel = Value
             _pictureBox.Refresh()
         End Set
     End Property
@@ -241,7 +241,7 @@ Public Class CurveCtrl
         End Set
     End Property
     <Category("网格"), Description("整个y轴对应的值"), DefaultValue(1)> _
-    Public Property YScalse() As Single
+    Public Property YScale() As Single
         Get
             Return _yScale
         End Get
@@ -254,12 +254,12 @@ Public Class CurveCtrl
         End Set
     End Property
     <Category("网格"), Description("y轴上要显示的数值,如果为0,不显示"), DefaultValue(0)> _
-    Public Property YGraduateLable() As Integer
+    Public Property YGraduateLabel() As Integer
         Get
-            Return _yGraduateLable
+            Return _yGraduateLabel
         End Get
         Set(ByVal Value As Integer)
-            _yGraduateLable = Value
+            _yGraduateLabel = Value
             _pictureBox.Refresh()
         End Set
     End Property
@@ -468,7 +468,7 @@ Public Class CurveCtrl
         ' The scale only grows here. A value above it becomes the new full half-height, and all
         ' earlier samples shrink with it on this redraw.
         If _yScale < value Then
-            YScalse = value
+            YScale = value
         End If
 
         ' This shifts the history back one slot, so the oldest value falls off the end.

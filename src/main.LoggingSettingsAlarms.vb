@@ -25,7 +25,7 @@ Partial Public Class main
 
         ' Rows and chart points are added only while reading is on and after the first reading has
         ' arrived, so the grid never fills with empty labels.
-        If (Me.rabRead.Checked And fistReadValue) Then
+        If (Me.rabRead.Checked And firstReadValue) Then
             ListCurve = ListCurve + 1
             With Me.DataGridView1.Rows
                 .Add(ListCurve, Date.Now, Lab75.Text, Lab1000.Text)
@@ -53,7 +53,7 @@ Partial Public Class main
         End If
     End Sub
 
-    Private Sub RB_read_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rabRead.CheckedChanged
+    Private Sub rabRead_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rabRead.CheckedChanged
         ' The sensor timer runs only while the read option is checked.
         Timer_sensor.Enabled = Me.rabRead.Checked
     End Sub
@@ -84,7 +84,7 @@ Partial Public Class main
         End If
     End Sub
 
-    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click '保存设置修改
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click '保存设置修改
         ' The empty Catch means any failure below silently skips the remaining assignments, the
         ' save and the message.
         Try
@@ -150,7 +150,7 @@ Partial Public Class main
             ' Each send runs on a new thread so SMTP does not block the form. IsBackground lets
             ' the process exit during a send. A slow send can overlap the next tick's send.
             Dim EmailThreadSerial As Thread
-            EmailThreadSerial = New Thread(AddressOf sendEmial)
+            EmailThreadSerial = New Thread(AddressOf sendEmail)
             EmailThreadSerial.IsBackground = True
             EmailThreadSerial.Start(MBody)
         ElseIf Me.rabSendAlarm.Checked Then
@@ -161,14 +161,14 @@ Partial Public Class main
                 ' Val of an empty limit box is 0.
                 If Val(Lab75.Text) <= Val(txtEnviLower.Text) Or Val(Lab75.Text) >= Val(txtEnviUpper.Text) Then
                     Dim EmailThreadAlarm As Thread
-                    EmailThreadAlarm = New Thread(AddressOf sendEmial)
+                    EmailThreadAlarm = New Thread(AddressOf sendEmail)
                     EmailThreadAlarm.IsBackground = True
                     EmailThreadAlarm.Start(MBody)
                 End If
             Else
                 If Val(Lab1000.Text) <= Val(Me.txtTherLower.Text) Or Val(Lab1000.Text) >= Val(Me.txtTherUpper.Text) Or Val(Lab75.Text) <= Val(Me.txtEnviLower.Text) Or Val(Lab75.Text) >= Val(Me.txtEnviUpper.Text) Then
                     Dim EmailThreadAlarm As Thread
-                    EmailThreadAlarm = New Thread(AddressOf sendEmial)
+                    EmailThreadAlarm = New Thread(AddressOf sendEmail)
                     EmailThreadAlarm.IsBackground = True
                     EmailThreadAlarm.Start(MBody)
 
@@ -179,7 +179,7 @@ Partial Public Class main
     End Sub
 
     ''' <summary>
-    ''' sendEmial runs on a worker thread, so the label update is re-posted to the UI thread. Invoke
+    ''' sendEmail runs on a worker thread, so the label update is re-posted to the UI thread. Invoke
     ''' waits until the UI thread has run it.
     ''' </summary>
     Private Sub SetText(ByVal [text] As String)
@@ -197,7 +197,7 @@ Partial Public Class main
     ''' being raised. The label always shows the running totals, e.g. 3 sent and 1 failed gives "3
     ''' success/4 total".
     ''' </summary>
-    Private Sub sendEmial(ByVal Mbody As String)
+    Private Sub sendEmail(ByVal Mbody As String)
         '发送邮件
         Try
             Dim smtp As New SmtpClient()
@@ -251,9 +251,9 @@ Partial Public Class main
         MessageBox.Show(indexHtValue(htShowText, "savesuccess"))
     End Sub
 
-    Private Sub numEmail_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nudEmail.ValueChanged
+    Private Sub nudEmail_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nudEmail.ValueChanged
         If isFormLoadOver Then
-            ' Minutes to milliseconds, as in Form1_Load. The value is saved at once, unlike the
+            ' Minutes to milliseconds, as in main_Load. The value is saved at once, unlike the
             ' recording interval.
             timer_Email.Interval = nudEmail.Value * 60 * 1000
             My.Settings.SendMailTick = Me.nudEmail.Value
@@ -307,7 +307,7 @@ Partial Public Class main
     ''' <summary>
     ''' This changes only the running timer. The interval is persisted when the settings are saved.
     ''' </summary>
-    Private Sub NUD_record_ValueChanged_1(sender As System.Object, e As System.EventArgs) Handles nudRecord.ValueChanged
+    Private Sub nudRecord_ValueChanged(sender As System.Object, e As System.EventArgs) Handles nudRecord.ValueChanged
         If isFormLoadOver Then
             TimerLogData.Interval = nudRecord.Value * 1000
         End If
@@ -577,7 +577,7 @@ Public Class PlaySound
 End Class
 
 
-Module Module1
+Module Sensor
 
     ''' <summary>
     ''' Running statistics shown in the Max, Min and Avg labels and reformatted when the language

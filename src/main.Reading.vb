@@ -48,9 +48,9 @@ Partial Public Class main
         End While
         Return Nothing
     End Function
-    Public Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Public Sub main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         GroupBox4.Hide()
-        Dim laststArr() As String
+        Dim lastArr() As String
         If My.Settings.firstRunProgramer Then
             Dim f As New FormFirsSelectLanguage
             f.ShowDialog()
@@ -71,7 +71,7 @@ Partial Public Class main
         cboLanguage.ValueMember = "languageValue"
         cboLanguage.SelectedIndex = My.Settings.Language  '选择上次的语言
 
-        Call INTTeechart()
+        Call InitTeeChart()
 
         timer_Email.Enabled = False
         CHic = "T"
@@ -144,9 +144,9 @@ Partial Public Class main
 
         ' The fields are stored in this order, joined by "^": host, sender, name, password,
         ' receiver, prefix. Missing trailing fields stay Nothing and show as empty boxes.
-        laststArr = My.Settings.EmailSetting.Split("^")
-        For t = 0 To laststArr.Length - 1
-            emailArr(t) = laststArr(t)
+        lastArr = My.Settings.EmailSetting.Split("^")
+        For t = 0 To lastArr.Length - 1
+            emailArr(t) = lastArr(t)
         Next
         Try
             TBhost.Text = emailArr(0)
@@ -189,17 +189,17 @@ Partial Public Class main
         isFormLoadOver = True
 
     End Sub
-    Public Sub INTTeechart()
+    Public Sub InitTeeChart()
         With TChart1
             .Legend.Visible = True
         End With
     End Sub
-    Public Sub MaXMinAverage_firstData()
+    Public Sub MaxMinAverage_firstData()
         ' Starts max, min and average from the current reading, so the first comparisons are
         ' against a real value.
-        maxTEMP = Temp_Buffer
-        minTEMP = Temp_Buffer
-        avtemp = Temp_Buffer
+        maxTEMP = tempEnvir
+        minTEMP = tempEnvir
+        avtemp = tempEnvir
         Lab_max.Text = indexHtValue(htShowText, "Max") & Format(maxTEMP, "0.00")
         Lab_min.Text = indexHtValue(htShowText, "Min") & Format(minTEMP, "0.00")
         Lab_AV.Text = indexHtValue(htShowText, "Avg") & Format(avtemp, "0.00")
@@ -436,9 +436,9 @@ bug:
         End If
         ' threadFlag lets only one read thread run at a time; threadRead sets it back to True when
         ' it finishes. The values handled below are whatever the last finished read left in
-        ' temp1000 and Temp_Buffer.
+        ' temp1000 and tempEnvir.
         If threadFlag = True Then
-            Dim sendT As Thread = New Thread(AddressOf threadRead)
+            Dim readThread As Thread = New Thread(AddressOf threadRead)
             threadFlag = False
             If Read_flag = 0 Then
                 Lab75.ForeColor = Color.Red
@@ -455,38 +455,38 @@ bug:
             If firstThreadRead = False Then
                 ' Offset is added before the gain and the error repair after it. Example: raw 25,
                 ' offset 1, gain 1.02, repair 0.3 gives 26.82 C.
-                Temp_Buffer = (Temp_Buffer + My.Settings.EnvironmentOffset) * My.Settings.EnvironmentGain
+                tempEnvir = (tempEnvir + My.Settings.EnvironmentOffset) * My.Settings.EnvironmentGain
                 temp1000 = (temp1000 + (My.Settings.ThermometerOffset)) * My.Settings.ThermometerGain
-                Temp_Buffer += My.Settings.ErrorRepair
+                tempEnvir += My.Settings.ErrorRepair
                 temp1000 += My.Settings.errorT1000
                 ' Limits, min, max and average all use the unit shown, so they hold Fahrenheit
                 ' while F is selected. Example: 26.82 C becomes 80.28 F.
                 If My.Settings.Temp_UnitCF = 1 Then '精度由一位变为两位即可 modify 0.1变为0.01
-                    Temp_Buffer = (Temp_Buffer * 9 / 5) + 32
+                    tempEnvir = (tempEnvir * 9 / 5) + 32
                     temp1000 = (temp1000 * 9 / 5) + 32
 
-                    Lab75.Text = Format(Temp_Buffer, "##0.00") & " F"
+                    Lab75.Text = Format(tempEnvir, "##0.00") & " F"
                     Lab1000.Text = Format(temp1000, "##0.00") & " F"
 
                 Else
                     Lab1000.Text = Format(temp1000, "##0.00") & " C"
-                    Lab75.Text = Format(Temp_Buffer, "##0.00") & " C"
+                    Lab75.Text = Format(tempEnvir, "##0.00") & " C"
 
                 End If
-                fistReadValue = True
+                firstReadValue = True
                 NotifyIcon1.Text = Lab1000.Text
-                If Temp_Buffer > maxTEMP Then
-                    maxTEMP = Temp_Buffer
+                If tempEnvir > maxTEMP Then
+                    maxTEMP = tempEnvir
                     Lab_max.Text = indexHtValue(htShowText, "Max") & Format(maxTEMP, "0.00")
                 End If
-                If Temp_Buffer < minTEMP Then
-                    minTEMP = Temp_Buffer
+                If tempEnvir < minTEMP Then
+                    minTEMP = tempEnvir
                     Lab_min.Text = indexHtValue(htShowText, "Min") & Format(minTEMP, "0.00")
                 End If
                 ' This is a running half-and-half average, not a mean of all readings: each new
                 ' value weighs as much as all earlier ones together. Example: average 20, new 24
                 ' gives 22. Format also rounds the stored value to two decimals.
-                avtemp = Format((avtemp + Temp_Buffer) / 2, "0.00")
+                avtemp = Format((avtemp + tempEnvir) / 2, "0.00")
                 Lab_AV.Text = indexHtValue(htShowText, "Avg") & avtemp
                 ' The raw reading decides, as calibration and smoothing change the 1023.75 mark.
                 If openThermocouple Then
@@ -515,9 +515,9 @@ bug:
             ' can't change the values they use.
             If firstData Then
                 firstData = False
-                Call MaXMinAverage_firstData()
+                Call MaxMinAverage_firstData()
             End If
-            sendT.Start()
+            readThread.Start()
 
         End If
 
@@ -549,7 +549,7 @@ bug:
         End If
     End Sub
     Public Sub threadRead()
-        Call GetTH1000Too(temp1000, Temp_Buffer)
+        Call GetTH1000Too(temp1000, tempEnvir)
         ' After an open thermocouple the history holds its 1023.75 mark, so the next reading
         ' starts the smoothing anew.
         If openThermocouple Then lastTemp = temp1000
@@ -558,15 +558,15 @@ bug:
         ' reading.
         If firstRead Then
             lastTemp = temp1000
-            lastEnvir = Temp_Buffer
+            lastEnvir = tempEnvir
             firstRead = False
         End If
         ' Smooths each raw reading with the previous smoothed value. Example: last 20.00, raw
         ' 24.00 gives 22.00, then raw 24.00 again gives 23.00.
         temp1000 = (lastTemp + temp1000) / 2
-        Temp_Buffer = (lastEnvir + Temp_Buffer) / 2
+        tempEnvir = (lastEnvir + tempEnvir) / 2
         lastTemp = temp1000
-        lastEnvir = Temp_Buffer
+        lastEnvir = tempEnvir
         ' Raises firstData once, so the next tick seeds max, min and average from a real reading
         ' rather than from their starting values.
         If firstThreadRead Then
@@ -589,7 +589,7 @@ bug:
     Private Sub Button2_Click_3(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ListCurve = 0
         TChart1.ClearChart()
-        Call INTTeechart()
+        Call InitTeeChart()
     End Sub
 
 End Class

@@ -85,11 +85,11 @@ Partial Public Class main
     Friend WithEvents txtSaveDir As System.Windows.Forms.TextBox
 
     ''' <summary>
-    ''' Temp_Buffer has no As clause, so under Option Explicit it is typed Object. These Shared
+    ''' tempEnvir has no As clause, so under Option Explicit it is typed Object. These Shared
     ''' fields hold one value for the whole program, shared by every instance of this form, not one
     ''' value per window.
     ''' </summary>
-    Public Shared Temp_Buffer
+    Public Shared tempEnvir
     Public Shared zhongEng As String
     Public Shared Obj As Byte
 
@@ -116,8 +116,8 @@ Partial Public Class main
     Dim writeFileflag = True
     Public Shared CHic As String
     Public RecordTimeInterval As Integer
-    Dim recorTimeCount As Integer = 0
-    Dim fistReadValue As Boolean = False
+    Dim recordTimeCount As Integer = 0
+    Dim firstReadValue As Boolean = False
     Dim firstData As Boolean = False
     Dim firstThreadRead As Boolean = True
     Dim threadFlag As Boolean = True
