@@ -27,7 +27,7 @@ Public Class FormFirsSelectLanguage
 
     Private Sub cboLanguageList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLanguageList.SelectedIndexChanged
         If isLoad = True Then
-            LanguageSwitch.WriteDefaultLanguage(CStr(cboLanguageList.SelectedValue))
+            LanguageSwitch.WriteDefaultLanguage(cboLanguageList.SelectedValue)
         End If
     End Sub
 End Class

@@ -35,9 +35,9 @@ Partial Public Class main
             ' Series(0) is the ambient reading and Series(1) the thermocouple, which is plotted
             ' only when My.Settings.Lab1000 is set. Val returns 0 for non-numeric text such as an
             ' error label, so such a reading plots as 0.
-            Me.TChart1.Series(0).AddXY(ListCurve, Val(Lab75.Text), Microsoft.VisualBasic.FormatDateTime(Now(), DateFormat.LongTime).ToString, 1)
+            Me.TChart1.Series(0).AddXY(ListCurve, Val(Lab75.Text), Microsoft.VisualBasic.FormatDateTime(Now(), DateFormat.LongTime), 1)
             If My.Settings.Lab1000 Then
-                Me.TChart1.Series(1).AddXY(ListCurve, Val(Lab1000.Text), Microsoft.VisualBasic.FormatDateTime(Now(), DateFormat.LongTime).ToString, 1)
+                Me.TChart1.Series(1).AddXY(ListCurve, Val(Lab1000.Text), Microsoft.VisualBasic.FormatDateTime(Now(), DateFormat.LongTime), 1)
             End If
         End If
 
@@ -135,15 +135,11 @@ Partial Public Class main
     End Sub
 
     Private Sub timer_Email_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timer_Email.Tick
-        Dim MBody, Mtitle As String
-        Mtitle = ""
-        MBody = ""
+        Dim MBody As String
 
         ' The labels come from the language table. With the English keys, a body reads like
-        ' "TH1000:Thermocouple:120.5 Environment:24.8  Time:..." and the time is appended after
-        ' the subject text is built.
+        ' "TH1000:Thermocouple:120.5 Environment:24.8  Time:...".
         MBody = "TH1000:" & indexHtValue(htShowText, "Thermocouple") & ":" & Lab1000.Text & " " & indexHtValue(htShowText, "Environment") & ":" & Lab75.Text
-        Mtitle = Me.txtprefix.Text & " " & MBody
         MBody = MBody & "  " & indexHtValue(htShowText, "Time") & ":" & Date.Now
         If Me.rabSendserial.Checked Then
 
@@ -425,8 +421,7 @@ Partial Public Class main
         ' names and full paths are accepted, whatever the current folder.
         soundFile = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, soundFile)
         If System.IO.File.Exists(soundFile) = True Then
-            Dim PlaySoundNew As PlaySound = New PlaySound
-            PlaySoundNew.PlaySound(soundFile)
+            Call New PlaySound().PlaySound(soundFile)
         End If
 
 
@@ -450,13 +445,12 @@ Partial Public Class main
     End Sub
 
     Private Sub btnTWavBro_Click(sender As System.Object, e As System.EventArgs) Handles btnTWavBro.Click
-        Dim initialStr As String = txtTWavPath.Text
         Dim fd As New OpenFileDialog '' 'openFileDialog1实例
 
         With fd
             ' The stored path is relative to the startup folder, so it is widened to a full path
             ' for the dialog.
-            .FileName = System.Windows.Forms.Application.StartupPath + "\" + initialStr
+            .FileName = System.Windows.Forms.Application.StartupPath + "\" + txtTWavPath.Text
             .Filter = "wave files|*.wav" '设置要选择的文件的类型
         End With
         fd.ShowDialog() '显示对话框 
@@ -475,11 +469,10 @@ Partial Public Class main
     End Sub
 
     Private Sub btnTExeBro_Click(sender As System.Object, e As System.EventArgs) Handles btnTExeBro.Click
-        Dim initialStr As String = txtTExePath.Text
         Dim fd As New OpenFileDialog '' 'openFileDialog1实例
 
         With fd
-            .FileName = initialStr
+            .FileName = txtTExePath.Text
             .Filter = "exe files|*.exe" '设置要选择的文件的类型
         End With
         fd.ShowDialog() '显示对话框 
@@ -494,11 +487,10 @@ Partial Public Class main
     End Sub
 
     Private Sub btnEWavBro_Click(sender As System.Object, e As System.EventArgs) Handles btnEWavBro.Click
-        Dim initialStr As String = txtEWavPath.Text
         Dim fd As New OpenFileDialog '' 'openFileDialog1实例
 
         With fd
-            .FileName = System.Windows.Forms.Application.StartupPath + "\" + initialStr
+            .FileName = System.Windows.Forms.Application.StartupPath + "\" + txtEWavPath.Text
             .Filter = "wave files|*.wav" '设置要选择的文件的类型
         End With
         fd.ShowDialog() '显示对话框 
@@ -513,11 +505,10 @@ Partial Public Class main
     End Sub
 
     Private Sub btnEExeBro_Click(sender As System.Object, e As System.EventArgs) Handles btnEExeBro.Click
-        Dim initialStr As String = txtEExePath.Text
         Dim fd As New OpenFileDialog '' 'openFileDialog1实例
 
         With fd
-            .FileName = initialStr
+            .FileName = txtEExePath.Text
             .Filter = "exe files|*.exe" '设置要选择的文件的类型
         End With
         fd.ShowDialog() '显示对话框 

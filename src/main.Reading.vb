@@ -10,7 +10,7 @@ Partial Public Class main
     Public Sub OpenPort() ''串口选择
         Try
             '返回值小于0打开串口失败 = 0设备不存在 = 2波特率不支持 需要关闭设备 再重新开启 = 1 成功
-            Dim funret As Int32 = InitSensor(0, openPortName)
+            InitSensor(0, openPortName)
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
@@ -405,9 +405,8 @@ bug:
         Dim defaultpath As String = My.Settings.SaveDir '路径
         Dim filepath As String
         Dim LogDateTime As String
-        Dim Year, Month, Day, Hour As DateTime
-        Year = DateTime.Now() : Month = DateTime.Now() : Day = DateTime.Now() : Hour = DateTime.Now()
-        LogDateTime = Year.Year & "Y" & Month.Month & "M" & Day.Day & "D" & Hour.Hour & "h"
+        Dim logTime As DateTime = DateTime.Now()
+        LogDateTime = logTime.Year & "Y" & logTime.Month & "M" & logTime.Day & "D" & logTime.Hour & "h"
         ' One file per clock hour. The year, month, day and hour are not zero-padded.
         filepath = defaultpath + "\TH1000" + LogDateTime & ".csv"
         If My.Computer.FileSystem.DirectoryExists(defaultpath) = False Then
