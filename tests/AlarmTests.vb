@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Job 9: the alarms.</summary>
+''' <summary>The alarms.</summary>
 Public Class AlarmTests
 
     <Theory>

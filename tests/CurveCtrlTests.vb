@@ -1,7 +1,7 @@
 Imports System.Drawing
 Imports TH1000
 
-''' <summary>Job 13: CurveCtrl plots what DrawItem gets over its grid and axes.</summary>
+''' <summary>CurveCtrl plots what DrawItem gets over its grid and axes.</summary>
 Public Class CurveCtrlTests
 
     <Fact>

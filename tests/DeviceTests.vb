@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Jobs 3, 4 and 5: connecting, checking the device and reading it.</summary>
+''' <summary>Connecting, checking the device and reading it.</summary>
 Public Class DeviceTests
 
     <Fact>

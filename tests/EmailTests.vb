@@ -2,7 +2,7 @@ Imports System.Net.Sockets
 Imports System.Text
 Imports TH1000
 
-''' <summary>Job 10: e-mail, received by Python's own SMTP debugging server on this machine.</summary>
+''' <summary>E-mail, received by Python's own SMTP debugging server on this machine.</summary>
 Public Class EmailTests
 
     <Fact>

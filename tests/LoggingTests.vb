@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Microsoft.Win32
 
-''' <summary>Jobs 6, 7, 8 and 12: logging, showing data, the settings and the startup mode.</summary>
+''' <summary>Logging, showing data, the settings and the startup mode.</summary>
 Public Class LoggingTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports TH1000
 
-''' <summary>Jobs 1, 2 and 11: the start, the first run's language and switching language.</summary>
+''' <summary>The start, the first run's language and switching language.</summary>
 Public Class StartTests
 
     <Fact>
