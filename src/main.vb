@@ -84,20 +84,12 @@ Partial Public Class main
     Friend WithEvents lblSavePath As System.Windows.Forms.Label
     Friend WithEvents txtSaveDir As System.Windows.Forms.TextBox
 
-    ''' <summary>
-    ''' tempEnvir has no As clause, so under Option Explicit it is typed Object. These Shared
-    ''' fields hold one value for the whole program, shared by every instance of this form, not one
-    ''' value per window.
-    ''' </summary>
     Public Shared tempEnvir
     Public Shared zhongEng As String
     Public Shared Obj As Byte
 
     Private isFormLoadOver As Boolean = False
     Public Shared ListNo As Long
-    ''' <summary>
-    ''' A class-level Dim is Private, so these fields are visible only inside this class.
-    ''' </summary>
     Dim firstRead As Boolean = True
     Dim lastTemp As Double
     Dim lastEnvir As Double
@@ -109,10 +101,6 @@ Partial Public Class main
     Dim enviLower As Double
     Public Shared MaxMin As Byte
     Public ListCurve As Long = 0
-    ''' <summary>
-    ''' writeFileflag has no As clause, so its type depends on Option Infer. With Option Infer on it
-    ''' is a Boolean, and otherwise it is an Object.
-    ''' </summary>
     Dim writeFileflag = True
     Public Shared CHic As String
     Public RecordTimeInterval As Integer
@@ -126,20 +114,12 @@ Partial Public Class main
     ''' thermocouple, before smoothing and calibration change that value.
     ''' </summary>
     Dim openThermocouple As Boolean = False
-    ''' <summary>
-    ''' A Hashtable stores keys and values as Object, so every read needs a cast. Looking up a
-    ''' missing key returns Nothing rather than throwing.
-    ''' </summary>
     Private htShowText As New Hashtable
 
 #Region "TH1000"
     Public openPortName As Integer
 #End Region
 
-    ''' <summary>
-    ''' InitializeComponent has to run before any control field is touched, because every control
-    ''' field stays Nothing until it runs.
-    ''' </summary>
     Public Sub New()
         InitializeComponent()
     End Sub
@@ -147,14 +127,9 @@ Partial Public Class main
     'Form 覆寫 Dispose 以清除元件清單。
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' The components container is filled only when the designer adds non-control components,
-        ' so it can be Nothing. The disposing flag is False when the finalizer runs, and in that
-        ' case other managed objects must not be touched.
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
-        ' The base Dispose must always run, even when components is Nothing, so the window handle
-        ' and the child controls are released.
         MyBase.Dispose(disposing)
     End Sub
 
